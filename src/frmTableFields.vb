@@ -146,7 +146,9 @@ Public Class frmTableFields
     ' * 備考      : 
     '****************************************************************************************************
     Private Sub cmdMin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdMin.Click
-
+        ' The compact size is the one Resize falls back to below the minimum.
+        Me.Width = mFORM_MIN_W + mINT_INTERVAL
+        Me.Height = mFORM_MIN_H + mINT_INTERVAL
     End Sub
 
     '****************************************************************************************************
