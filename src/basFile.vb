@@ -134,7 +134,13 @@ Module basFile
 	''' </summary>
 	Public Sub pOpenExplorer(ByVal strPath As String)
 		Try
-			Process.Start(New ProcessStartInfo(strPath) With {.UseShellExecute = True})
+			Try
+				Process.Start(New ProcessStartInfo(strPath) With {.UseShellExecute = True})
+			Catch exShell As System.ComponentModel.Win32Exception
+				' Mono's shell does not hand a document or folder on by itself: xdg-open is the
+				' desktop's handler there.
+				Process.Start("xdg-open", """" & strPath & """")
+			End Try
 		Catch ex As Exception
 			MessageBox.Show(strPath & vbCrLf & " " & ex.Message, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 		End Try
