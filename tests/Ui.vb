@@ -155,7 +155,7 @@ Friend Module Ui
         Dim strConn As String = "Host=" & Setting("PGHOST") & ";Port=" & Setting("PGPORT") & ";Username=" & Setting("PGUSER") & ";Password=" & Setting("PGPASSWORD")
         Exec(strConn & ";Database=postgres",
              "DROP DATABASE IF EXISTS valrinia_a", "DROP DATABASE IF EXISTS valrinia_b",
-             "CREATE DATABASE valrinia_a", "CREATE DATABASE valrinia_b")
+             "CREATE DATABASE valrinia_a TEMPLATE template0", "CREATE DATABASE valrinia_b TEMPLATE template0")
         Exec(strConn & ";Database=valrinia_a",
              "CREATE TABLE only_a (id integer)",
              "CREATE SCHEMA sales", "CREATE TABLE sales.orders (id integer)",
