@@ -8,7 +8,7 @@ Public Class MatchingTests
                    IO.File.WriteAllText(strOld, "")
                    IO.File.SetLastWriteTime(strOld, Now.AddDays(-100))
 
-                   Dim f As frmMain = Ui.CheckStart()
+                   Dim f As frmMain = Ui.CheckStart(True)
                    Dim lstComments As List(Of String) = f.objGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)).ToList()
                    Dim lstTables As List(Of String) = f.objGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(6).Value) & "|" & CStr(r.Cells(7).Value)).ToList()
 
@@ -34,6 +34,8 @@ Public Class MatchingTests
                    Assert.Equal(17, Ui.StoreCount("T_TABLEINFO", strKey))
                    Dim strLogs As String = IO.Path.GetDirectoryName(strOld)
                    Assert.False(IO.File.Exists(strOld))
+                   Assert.Single(IO.Directory.GetFiles(strLogs, "sql_NPGTableInfo_*.txt"))
+                   Assert.Single(IO.Directory.GetFiles(strLogs, "sql_MDBGetTableInfo_01_*.txt"))
                    Assert.Contains(" Open MDB File", IO.File.ReadAllText(IO.Directory.GetFiles(strLogs, "valriNia_*.log").Single()))
                End Sub)
     End Sub

@@ -183,11 +183,12 @@ Friend Module Ui
 
     ''' <summary>
     ''' Connects A (valrinia_a) and B (valrinia_b) and runs Check Start, going ahead at the
-    ''' question about the different database names.
+    ''' question about the different database names; bolDebug stands for /debug on the command line.
     ''' </summary>
-    Friend Function CheckStart() As frmMain
+    Friend Function CheckStart(Optional ByVal bolDebug As Boolean = False) As frmMain
         MakeDatabases()
         Dim f As frmMain = OpenMain()
+        GetType(frmMain).GetField("mbolDebugMode", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, bolDebug)
         TypeServer(f, True, "valrinia_a")
         TypeServer(f, False, "valrinia_b")
         f.cmdNPGConnectAll.PerformClick()
