@@ -274,20 +274,9 @@ Namespace Global.Microsoft.Office.Interop.Excel
         End Property
 
         ''' <summary>
-        ''' Get: one cell's value, or a (1 To rows, 1 To cols) array. Set: a single value fills every
-        ''' cell; a 1-D array fills each row of the range left to right.
+        ''' A single value fills every cell; a 1-D array fills each row of the range left to right.
         ''' </summary>
-        Public Property Value As Object
-            Get
-                If intRow1 = intRow2 AndAlso intCol1 = intCol2 Then Return objSheet.CellValue(intRow1, intCol1)
-                Dim objValues As Array = Array.CreateInstance(GetType(Object), {intRow2 - intRow1 + 1, intCol2 - intCol1 + 1}, {1, 1})
-                For intRow As Integer = intRow1 To intRow2
-                    For intCol As Integer = intCol1 To intCol2
-                        objValues.SetValue(objSheet.CellValue(intRow, intCol), intRow - intRow1 + 1, intCol - intCol1 + 1)
-                    Next
-                Next
-                Return objValues
-            End Get
+        Public WriteOnly Property Value As Object
             Set(ByVal objValue As Object)
                 Dim objValues As Array = TryCast(objValue, Array)
                 For intRow As Integer = intRow1 To intRow2

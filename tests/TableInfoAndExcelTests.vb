@@ -19,6 +19,9 @@ Public Class TableInfoAndExcelTests
                    Assert.Equal(6, Comments(t.objGridA).Where(Function(s) s = "Match Field").Count())
                    Assert.Equal(6, Comments(t.objGridB).Where(Function(s) s = "Match Field").Count())
                    Assert.Equal("", Comments(t.objGridA)(Keys(t.objGridA).IndexOf("public-shared-only_a_col")))
+                   Assert.Equal("10 (2)", t.objGridA(7, Keys(t.objGridA).IndexOf("public-shared-price")).Value)
+                   Assert.Equal("30", t.objGridB(7, Keys(t.objGridB).IndexOf("public-shared-name")).Value)
+                   Assert.Equal("", t.objGridB(7, Keys(t.objGridB).IndexOf("public-shared-kind")).Value)
 
                    t.objGridA.CurrentCell = t.objGridA(3, Keys(t.objGridA).IndexOf("public-shared-price"))
                    Assert.True(t.objGridB(3, Keys(t.objGridB).IndexOf("public-shared-price")).Selected)
