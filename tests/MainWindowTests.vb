@@ -15,7 +15,7 @@ Public Class MainWindowTests
                    f.Size = New Drawing.Size(1000, 700)
                    f.cmdClose.PerformClick()
                    Assert.Contains("PASSWORD_A:" & Convert.ToBase64String(Text.Encoding.UTF8.GetBytes("secret")),
-                                   IO.File.ReadAllText(IO.Path.Combine(Ui.Home, "config", "Nasuby", "valriNia", "valriNia_frmMain_Setting.ini")))
+                                   IO.File.ReadAllText(IO.Path.Combine(Ui.SettingsFolder, "valriNia_frmMain_Setting.ini")))
                End Sub)
         Ui.Run(Sub()
                    Dim f As frmMain = Ui.OpenMain()
@@ -142,7 +142,7 @@ Public Class MainWindowTests
         Ui.Run(Sub()
                    Dim f As frmMain = Ui.OpenMain()
                    f.cmdLog.PerformClick()
-                   Assert.Equal(IO.Path.Combine(Ui.Home, "config", "Nasuby", "valriNia", "Log"), Ui.LastOpened())
+                   Assert.Equal(IO.Path.Combine(Ui.SettingsFolder, "Log"), Ui.LastOpened())
                End Sub)
     End Sub
 

@@ -3,7 +3,7 @@ Public Class MatchingTests
     <Fact>
     Public Sub CheckStartListsEveryDifferenceWithItsCount()
         Ui.Run(Sub()
-                   Dim strOld As String = IO.Path.Combine(Ui.Home, "config", "Nasuby", "valriNia", "Log", "old.log")
+                   Dim strOld As String = IO.Path.Combine(Ui.SettingsFolder, "Log", "old.log")
                    IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(strOld))
                    IO.File.WriteAllText(strOld, "")
                    IO.File.SetLastWriteTime(strOld, Now.AddDays(-100))
@@ -82,7 +82,7 @@ Public Class MatchingTests
                    f.cmdCheckData.PerformClick()
                    f.cmdCheckData.PerformClick()
                    f.cmdMDB.PerformClick()
-                   Assert.Equal(IO.Path.Combine(Ui.Home, "config", "Nasuby", "valriNia", "postgreSQLMatching.mdb"), Ui.LastOpened())
+                   Assert.Equal(IO.Path.Combine(Ui.SettingsFolder, "postgreSQLMatching.mdb"), Ui.LastOpened())
                    f.lstMatching.SelectedIndex = 0
                    Ui.Answers.Enqueue(DialogResult.Yes)
                    f.objMenuDelMatching.PerformClick()

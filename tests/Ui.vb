@@ -13,6 +13,13 @@ Friend Module Ui
 
     Private ReadOnly mStoreCopy As String = IO.Path.GetTempFileName()
 
+    ''' <summary>
+    ''' The program's settings folder (AppData\Nasuby\valriNia) under the test's own home.
+    ''' </summary>
+    Friend Function SettingsFolder() As String
+        Return IO.Path.Combine(Home, "config", "Nasuby", "valriNia")
+    End Function
+
     Friend Sub Run(ByVal action As Action, Optional ByVal bolNewHome As Boolean = True)
         If bolNewHome OrElse Home Is Nothing Then
             NewHome()
@@ -201,7 +208,7 @@ Friend Module Ui
     ''' Rows of a table of the store (the SQLite file standing in for the .mdb) under a key.
     ''' </summary>
     Friend Function StoreCount(ByVal strTable As String, ByVal strKey As String) As Long
-        Using objConn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & IO.Path.Combine(Home, "config", "Nasuby", "valriNia", "postgreSQLMatching.mdb"))
+        Using objConn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & IO.Path.Combine(SettingsFolder, "postgreSQLMatching.mdb"))
             objConn.Open()
             Using objCmd As New Mono.Data.Sqlite.SqliteCommand("SELECT COUNT(*) FROM " & strTable & " WHERE matching_key = @key", objConn)
                 objCmd.Parameters.AddWithValue("@key", strKey)
