@@ -26,8 +26,12 @@ Module basFile
 		Return Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
 	End Function
 
+	''' <summary>
+	''' The Desktop folder, created on every call (an account may not have one yet).
+	''' </summary>
 	Public Function pGetPath2DeskTop() As String
-		Return Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
+		pGetPath2DeskTop = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
+		pCreateFolder(pGetPath2DeskTop)
 	End Function
 
 	Public Function pGetPath2Temp() As String
@@ -75,10 +79,9 @@ Module basFile
 	''' ok when the file exists.
 	''' </summary>
 	Public Function pChk_File(ByVal strFile As String) As eRetCode
-		If System.IO.File.Exists(strFile) Then
-			Return eRetCode.ok
-		End If
-		Return eRetCode.failed
+		pChk_File = eRetCode.failed
+		If Not System.IO.File.Exists(strFile) Then Exit Function
+		pChk_File = eRetCode.ok
 	End Function
 
 	''' <summary>

@@ -52,8 +52,9 @@ Friend Module Ui
     End Sub
 
     ''' <summary>
-    ''' A new folder for the settings (AppData), the Desktop and the shell handler's record; the
-    ''' store file is put back beside the program, as a new installation has it.
+    ''' A new folder for the settings (AppData), the Desktop (not made: a new account may have
+    ''' none) and the shell handler's record; the store file is put back beside the program, as a
+    ''' new installation has it.
     ''' </summary>
     Private Sub NewHome()
         Dim strApp As String = AppDomain.CurrentDomain.BaseDirectory
@@ -64,7 +65,6 @@ Friend Module Ui
         IO.File.Copy(mStoreCopy, strStore, True)
 
         Home = IO.Path.Combine(IO.Path.GetTempPath(), "valriNia-test-" & Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(IO.Path.Combine(Home, "Desktop"))
         IO.Directory.CreateDirectory(IO.Path.Combine(Home, "bin"))
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", IO.Path.Combine(Home, "config"))
         Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", IO.Path.Combine(Home, "Desktop"))
