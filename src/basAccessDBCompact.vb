@@ -34,7 +34,7 @@ Module basAccessDBCompact
 
         pSource = strFileMDB
         pTemp = pSource & ".temp." & pGetFileName2ExtendName(pSource) ' 作業用
-        pBackup = pAdd_PathFileNet(pGetPathBackUpMDB(), pSource & ".backup")
+        pBackup = pAdd_PathFileNet(pGetPathBackUpMDB(), System.IO.Path.GetFileName(pSource) & ".backup")
         ' もしPCにtempファイルあればエラーになるので一度強制的に削除
         pFileDelete(pBackup, "")
         pFileDelete(pTemp, "")
@@ -191,7 +191,8 @@ pExit:
         pCreateFolder(pFolder)
         ' Any exception ends the loop silently, and the remaining files are kept.
         Try
-            pFiles1 = System.IO.Directory.GetFiles(pFolder, "*.mdb", System.IO.SearchOption.TopDirectoryOnly)
+            ' pCompactDatabase40 names its backups (file name).backup, with _yyyyMMdd after it when dated.
+            pFiles1 = System.IO.Directory.GetFiles(pFolder, "*.backup*", System.IO.SearchOption.TopDirectoryOnly)
             If pFiles1.Length = 0 Then Exit Try
             For i = 0 To pFiles1.Length - 1
                 pinfFile1 = pGetFileInfo(pFiles1(i), False, False)

@@ -94,4 +94,18 @@ Public Class MatchingTests
                    Assert.Equal("No Serach Data", f.lstMatching.Items(0))
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub CompactionBacksTheStoreUpInTheBackupFolderAndOldBackupsGo()
+        Ui.Run(Sub()
+                   Dim f As frmMain = Ui.CheckStart()
+                   Dim strStore As String = IO.Path.Combine(Ui.SettingsFolder, "postgreSQLMatching.mdb")
+                   Dim strBackup As String = IO.Path.Combine(Ui.SettingsFolder, "BackUp_MDB", "postgreSQLMatching.mdb.backup")
+                   Assert.Equal(eRetCode.ok, pCompactDatabase40(strStore, False, False, "", True))
+                   Assert.True(IO.File.Exists(strBackup))
+                   Assert.Equal(17, Ui.StoreCount("T_TABLEINFO", f.txtMATCHING_KEY.Text))
+                   pDelMDBBackUpFolderMDBFiles(-1)
+                   Assert.False(IO.File.Exists(strBackup))
+               End Sub)
+    End Sub
 End Class
