@@ -679,10 +679,10 @@ NEXT_1:
                 arInfA = OrgArrA(inAA)
                 For inAB = 0 To OrgArrB.Count - 1       '右側
                     arInfB = OrgArrB(inAB)
-                    ' Matching is one to one: each A row takes the first B row with the same key
-                    ' that no earlier A row has claimed. A key that appears twice in A and once in
-                    ' B marks only the first A row. The cost grows with the row count of A times
-                    ' that of B.
+                    ' Field matching is one to one: each A row takes the first B row with the same
+                    ' field key that no earlier A row has claimed. A field key that appears twice in
+                    ' A and once in B gives Match Field to the first A row only. The cost grows with
+                    ' the row count of A times that of B.
                     If arInfB.bolMatch = True Then                                      'マッチ済の行はスキップ
                         Continue For
                     ElseIf arInfA.strSeachKeyA = arInfB.strSeachKeyA Then
@@ -699,17 +699,17 @@ NEXT_1:
                         objGridA(COL_COMMENT, arInfA.intRowNo).Value = mMSG_MATCH_FIELD
                         objGridB(COL_COMMENT, arInfB.intRowNo).Value = mMSG_MATCH_FIELD
                         Exit For
-                    ElseIf arInfA.strSeachKeyA = arInfB.strSeachKeyA Then
+                    ElseIf arInfA.strSeachKeyB = arInfB.strSeachKeyB Then
+                        ' Same schema and table only: the B row is not claimed and the search goes
+                        ' on, so a later B row with the same field still gets its Match Field.
                         arInfA.strComment = mMSG_MATCH_TABLE
                         arInfB.strComment = mMSG_MATCH_TABLE
                         arInfA.bolMatch = True
-                        arInfB.bolMatch = True
                         OrgArrA(inAA) = arInfA
                         OrgArrB(inAB) = arInfB
                         'Grid
                         objGridA(COL_COMMENT, arInfA.intRowNo).Value = mMSG_MATCH_TABLE
                         objGridB(COL_COMMENT, arInfB.intRowNo).Value = mMSG_MATCH_TABLE
-                        Exit For
                     End If
                 Next
             Next
