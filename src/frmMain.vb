@@ -166,8 +166,9 @@ Partial Public Class frmMain
 
 		If lSize.Width < mFORM_MIN_W Or lSize.Height < mFORM_MIN_H Then
             '比率計算をすると「ちらつき」が発生するので、最低サイズ以下の場合は、最低サイズを表示
-            Me.Width = mFORM_MIN_W + lngInterval
-			Me.Height = mFORM_MIN_H + lngInterval
+            ' Only the direction below its minimum is reset, so the other can still change.
+            If lSize.Width < mFORM_MIN_W Then Me.Width = mFORM_MIN_W + lngInterval
+			If lSize.Height < mFORM_MIN_H Then Me.Height = mFORM_MIN_H + lngInterval
             ' Setting Width and Height raises Resize again. ClientSize is re-read so the rest of
             ' this pass uses the size actually applied.
             lSize = Me.ClientSize

@@ -113,11 +113,12 @@ Public Class frmTableFields
         With Me
             objSize = .ClientSize            'フォーム内部のクライアントサイズをオブジェクト変数へコピー
 
-            ' ClientSize is compared with the minimums but the outer size is reset, with 5 added.
+            ' ClientSize is compared with the minimums but the outer size is reset, with 5 added,
+            ' only in the direction that is below its minimum, so the other can still change.
             ' ClientSize is read again so the layout below uses the size that was applied.
             If objSize.Width < mFORM_MIN_W Or objSize.Height < mFORM_MIN_H Then      'フォームの最小サイズ以下になった場合
-                .Width = mFORM_MIN_W + mintInterval
-                .Height = mFORM_MIN_H + mintInterval
+                If objSize.Width < mFORM_MIN_W Then .Width = mFORM_MIN_W + mintInterval
+                If objSize.Height < mFORM_MIN_H Then .Height = mFORM_MIN_H + mintInterval
                 objSize = .ClientSize            'フォーム内部のクライアントサイズをオブジェクト変数へコピー
             End If
 

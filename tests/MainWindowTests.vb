@@ -156,6 +156,8 @@ Public Class MainWindowTests
                    Assert.Equal(f.cmdExcel.Left - f.cmdMin.Width - 5, f.cmdMin.Left)
                    f.cmdMin.PerformClick()
                    Assert.Equal(New Drawing.Size(925, 555), f.Size)
+                   f.Width = 1200
+                   Assert.Equal(New Drawing.Size(1200, 555), f.Size)
 
                    f.panLog.Visible = True
                    f.cmdCloseLog.PerformClick()

@@ -42,6 +42,8 @@ Public Class TableInfoAndExcelTests
 
                    t.cmdMin.PerformClick()
                    Assert.Equal(New Drawing.Size(961, 642), t.Size)
+                   t.Width = 1200
+                   Assert.Equal(New Drawing.Size(1200, 642), t.Size)
                    t.cmdClose.PerformClick()
                    Assert.False(f.pbolOpenFrmTableFields)
                End Sub)
