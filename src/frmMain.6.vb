@@ -384,7 +384,7 @@ Partial Public Class frmMain
                 objExcel.ActiveWorkbook.SaveAs(strPath_FileNameTemp)
                 objExcel.ActiveWorkbook.Close()
                 bolBook = False
-                pFileMove(strPath_FileNameTemp, strPath_FileNameOutput)
+                PutExcel = pFileMove(strPath_FileNameTemp, strPath_FileNameOutput)
 
             Catch ex As Exception
                 strMsg = "An error occurred in PutExcel"
@@ -413,7 +413,6 @@ Partial Public Class frmMain
             objExcel.Visible = False
 
             objExcel.Quit()
-            objExcel = Nothing
 
             Try
                 pReleaseComObject(objExcelSheet)
@@ -429,10 +428,12 @@ Partial Public Class frmMain
                 End If
                 MessageBox.Show(Me, strMsg, "confirm", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End Try
+            objExcel = Nothing
 
             Dim msgResultX As MsgBoxResult = MsgBoxResult.No
             strMsg = "open the output file?" 'ファイルを開きますか?'
-            msgResultX = MessageBox.Show(Me, strMsg, "confirm", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+            ' Asked only when the workbook reached the Desktop.
+            If PutExcel = eRetCode.ok Then msgResultX = MessageBox.Show(Me, strMsg, "confirm", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If msgResultX = MsgBoxResult.No Then
                 '-- no Action
             Else
@@ -448,7 +449,6 @@ Partial Public Class frmMain
         lblMessageStatus.Visible = False
         pDoevents()
 
-        PutExcel = eRetCode.failed
     End Function
 
     '******************************************************************************

@@ -717,6 +717,7 @@ NEXT_1:
             ' Restores the message text saved on entry, which was replaced while each side was
             ' loading.
             lblMessage.Text = strWkMessage
+            rtn = eRetCode.ok
 
 
         Catch ex As Exception
@@ -858,7 +859,7 @@ EXIT_PROC:
         Dim objGrid As New DataGridView        '比較対象のGrid
 
         Dim strSheetsNm As String = ""
-        Dim strCol As String = "G"
+        Dim strCol As String = "H"
 
         ' Both old files are deleted first, so a file still present afterwards is one that could
         ' not be removed.
@@ -999,8 +1000,8 @@ EXIT_PROC:
 
                 Next
 
-                'G列
-                objXlsSheet.Columns("G:G").Select()             'Column
+                'H列
+                objXlsSheet.Columns("H:H").Select()             'Column
                 With objXls.Selection
                     .ColumnWidth = 10
                     .HorizontalAlignment = basExcel.xlRight     '水平位置：右寄せ
@@ -1087,7 +1088,7 @@ NEXT_STT:
             objXls.ActiveWorkbook.Close()     'クローズ
             bolXlsNewBook = False                               'xlsBookクローズフラグ
 
-            Call pFileMove(strFileTemp, strPath_target_File)        '一度Local 転送後、ファイルを移動する(ファイルのロック回避)
+            rtn = pFileMove(strFileTemp, strPath_target_File)        '一度Local 転送後、ファイルを移動する(ファイルのロック回避)
 
         Catch ex As Exception
             strErrInfo = "PutExcel.でエラーがありました."
@@ -1123,8 +1124,6 @@ EXIT_PROC:
             objXls.Visible = False                  'Excelを表示しない = FALSE
             objXls.Quit()                           'Worksheetをクローズする
 
-            objXls = Nothing                                'Excel Release
-
             Dim mBtn As MsgBoxResult
             Try
                 Call pReleaseComObject(objXlsSheet)
@@ -1139,11 +1138,12 @@ EXIT_PROC:
                 End If
                 MessageBox.Show(Me, strErrInfo, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End Try
+            objXls = Nothing                                'Excel Release
 
-            ' The question is asked whenever Excel was started, including after an error.
+            ' The question is asked only when the workbook reached the Desktop.
             mBtn = MsgBoxResult.No
             strErrInfo = "出力先のファイルを開きますか?"
-            mBtn = MessageBox.Show(Me, strErrInfo, "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+            If rtn = eRetCode.ok Then mBtn = MessageBox.Show(Me, strErrInfo, "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
 
             If mBtn = MsgBoxResult.No Then
             Else
