@@ -147,8 +147,9 @@ Partial Public Class frmMain
                     End If
 
                 Loop Until strTemp Is Nothing
-                objST.Close()
             Catch ex As Exception
+            Finally
+                objST.Close()
             End Try
 
         Else
@@ -211,12 +212,12 @@ Partial Public Class frmMain
         Dim bolWidthApt As Boolean = False
         Dim strTemp As String = ""
         If intFontSize = 0 Then intFontSize = 9
+        '初期処理.
+        If mbolGridEventsIni = True Then Exit Sub
+
         '=========================
         '描画Objectの生成.
         objG = Me.CreateGraphics()
-
-        '初期処理.
-        If mbolGridEventsIni = True Then Exit Sub
         ' The flag is set before pDoevents so that a call arriving while events are processed does
         ' not rebuild the grid midway.
         mbolGridEventsIni = True
@@ -379,6 +380,7 @@ Partial Public Class frmMain
         'Columns Free Set.
         Me.objGrid.Columns(4).Frozen = True
 
+        objG.Dispose()
         pDoevents()
         ' The flag is only cleared here at the normal end, which lets GridIni run again.
         mbolGridEventsIni = False
@@ -429,7 +431,11 @@ Partial Public Class frmMain
         pAddListBoxItem(strErrMessage, Me.lstDB, True, False, True, False, False, False, True)
         '----------------------------
         'Log.
-        AddLog("PostgreSQL.に接続しました.", True, False, True)
+        If tRet = eRetCode.ok Then
+            AddLog("PostgreSQL.に接続しました.", True, False, True)
+        Else
+            AddLog(tblDBlist(0), True, True, True)
+        End If
         AddLog(infNPG.strHostName & " : " & infNPG.strDBname, False, False, True)
 
         Return tRet
