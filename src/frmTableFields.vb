@@ -301,12 +301,12 @@ EXIT_PROC:
 
         If mFntSize = 0 Then mFntSize = 9
 
-        gra = Me.CreateGraphics     'これが無いとダメ
-
         '-------------------------------------------------------------------------------
         ' 変数の初期化
         '-------------------------------------------------------------------------------
         If mbolGridEventsIni = True Then Exit Sub
+
+        gra = Me.CreateGraphics     'これが無いとダメ
 
         mbolGridEventsIni = True
         Call pDoevents()
@@ -407,6 +407,7 @@ SEARCH_NEXT_COLUMN:
         ' FIELD_NAME stay in view when scrolling sideways.
         objGrid.Columns(COL_FIELD_NAME).Frozen = True                '項目名の列をフリーズする
 
+        gra.Dispose()
         Call pDoevents()
         mbolGridEventsIni = False
 
@@ -518,6 +519,7 @@ SEARCH_NEXT_COLUMN:
                 '------------------------------------------------
                 If objCmbSchema.Items.Count > 0 And frmMain.pbolClearCombBox = False Then
                 Else
+                    objCmbSchema.Items.Clear()
                     objCmbSchema.Items.Add(pMSG_DATA_NON)
 
                     strSQL = "SELECT "
@@ -546,10 +548,6 @@ SEARCH_NEXT_COLUMN:
                         Loop
                     End If
                     objDataReader.Close()
-
-                    ' The flag is reset while side A is being read, so side B reloads its list
-                    ' only when that list is empty.
-                    frmMain.pbolClearCombBox = False
                 End If
 
                 '------------------------------------------------
@@ -667,6 +665,8 @@ NEXT_1:
                 '--------------------------------------------------------------------------------
                 objDataReader.Close()
             Next
+            ' Reset once both sides have reloaded their schema lists.
+            frmMain.pbolClearCombBox = False
 
             '***************************************************************************************************
             'マッチングをとる
