@@ -464,6 +464,8 @@ Partial Public Class frmMain
     '****************************************************************************** 
     Private Sub SetListBoxToTextBoxDbSetting(ByVal strLine As String)
         Dim strCols() As String = strLine.Split(vbTab)
+        ' A line without all the fields, such as the "No Serach Data" line, changes nothing.
+        If strCols.Length <= COL_LEN_STRING Then Exit Sub
         Try
             Me.txtMATCHING_KEY.Text = strCols(0).Trim
             'production
