@@ -996,7 +996,8 @@ Module basPostgreSQL
 				strSource = strSource.Replace("  ", " ")
 
 				' A definition without " from " gives -1 here, which IndexOf rejects as a start
-				' index. The Catch then sets rMsg and the result stays False.
+				' index. The Catch then sets rMsg, the result stays False and the Finally closes
+				' the reader.
 				iHasFrom = strSource.IndexOf(" from ")
 				iHasJoin = strSource.IndexOf(" join ", iHasFrom)
 				iHasUnion = strSource.IndexOf(" union ", iHasFrom)
@@ -1016,6 +1017,7 @@ Module basPostgreSQL
 			rMsg = "pNPGViewTableOne.でエラーがありました."
 			rMsg = rMsg & vbCrLf & " " & ex.Message
 		Finally
+			If NpgDr IsNot Nothing Then NpgDr.Close()
 			' NpgCmdオブジェクトの解放
 			NpgCmd.Dispose()
 		End Try

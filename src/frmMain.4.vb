@@ -504,9 +504,11 @@ NPGTableInfo_Skip:
             AddLog(strMsg.Replace(vbCrLf, ""), True, True, True)
         Finally
             ' When MDBConnect fails, the jump above skips the Try, so this Finally does not run in
-            ' that case.
+            ' that case. An error while a server is read leaves its reader and connection open.
             mMDBConn.Close()
             mMDBConn.Dispose()
+            If NpgSqlReader IsNot Nothing Then NpgSqlReader.Close()
+            If mNpgSQLConn IsNot Nothing Then mNpgSQLConn.Dispose()
         End Try
 
 NPGTableInfo_Exit:
