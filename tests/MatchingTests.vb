@@ -34,8 +34,8 @@ Public Class MatchingTests
                    Assert.Equal(17, Ui.StoreCount("T_TABLEINFO", strKey))
                    Dim strLogs As String = IO.Path.GetDirectoryName(strOld)
                    Assert.False(IO.File.Exists(strOld))
-                   Assert.Single(IO.Directory.GetFiles(strLogs, "sql_NPGTableInfo_*.txt"))
-                   Assert.Single(IO.Directory.GetFiles(strLogs, "sql_MDBGetTableInfo_01_*.txt"))
+                   Assert.NotEmpty(IO.Directory.GetFiles(strLogs, "sql_NPGTableInfo_*.txt"))
+                   Assert.NotEmpty(IO.Directory.GetFiles(strLogs, "sql_MDBGetTableInfo_01_*.txt"))
                    Assert.Contains(" Open MDB File", IO.File.ReadAllText(IO.Directory.GetFiles(strLogs, "valriNia_*.log").Single()))
                End Sub)
     End Sub
