@@ -239,7 +239,7 @@ Partial Class frmMain
         'objMenuMatch
         '
         Me.objMenuMatch.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.objMenuDelMatching})
-        Me.objMenuMatch.Name = "objMenuDB"
+        Me.objMenuMatch.Name = "objMenuMatch"
         Me.objMenuMatch.Size = New System.Drawing.Size(202, 26)
         '
         'objMenuDelMatching

@@ -432,17 +432,17 @@ Partial Public Class frmMain
                 ' Any open frmTableFields window is closed before new table info is read. The form
                 ' name is compared ignoring case, and any error while closing is ignored.
                 Try
-                    Dim boF_Form As Boolean = False
+                    Dim bolF_Form As Boolean = False
                     Dim frmTableFields As New Form
 
                     For Each f As Form In Application.OpenForms
                         If f.Name.ToLower = "frmtablefields" Then
-                            boF_Form = True
+                            bolF_Form = True
                             frmTableFields = f
                             Exit For
                         End If
                     Next
-                    If boF_Form = True Then
+                    If bolF_Form = True Then
                         frmTableFields.Close()
                         frmTableFields.Dispose()
                     End If
@@ -740,7 +740,7 @@ Partial Public Class frmMain
 
         'ValueChk
         If strArray.Length <> 5 Then
-            GoTo Exit_Renamed
+            GoTo DoubleClickEnd
         End If
 
         ' mbolServerASelect was set by whichever DB list button opened the panel, so the selected
@@ -778,7 +778,7 @@ Partial Public Class frmMain
 
         End If
 
-Exit_Renamed:
+DoubleClickEnd:
         panDBList.Visible = False
 
 
@@ -802,7 +802,7 @@ Exit_Renamed:
     ''' <summary>
     ''' Passes the selected line's text to SetListBoxToTextBoxDbSetting.
     ''' </summary>
-    Private Sub lstTableInfo_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lstMatching.SelectedIndexChanged
+    Private Sub lstMatching_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lstMatching.SelectedIndexChanged
 
         If lstMatching.Items.Count = 0 Then
             Exit Sub

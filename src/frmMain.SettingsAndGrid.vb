@@ -396,8 +396,8 @@ Partial Public Class frmMain
         Dim tRet As eRetCode = eRetCode.failed
         Dim strTemp As String = ""
         Dim infNPG As pinfDbSetting = New pinfDbSetting
-        Dim strErrMessage As String = ""
-        Dim tblDBlist As New List(Of String)
+        Dim strConnString As String = ""
+        Dim lstConnectLog As New List(Of String)
 
         '------------------------------------------------
         '初期処理.
@@ -424,17 +424,17 @@ Partial Public Class frmMain
         End If
 
         'PostgreSQl Open.
-        tRet = pNPGDbConnection(infNPG, mNpgSQLConn, tblDBlist, True, strErrMessage)
+        tRet = pNPGDbConnection(infNPG, mNpgSQLConn, lstConnectLog, True, strConnString)
 
         '----------------------------
         'DataBase一覧の設定.
-        pAddListBoxItem(strErrMessage, Me.lstDB, True, False, True, False, False, False, True)
+        pAddListBoxItem(strConnString, Me.lstDB, True, False, True, False, False, False, True)
         '----------------------------
         'Log.
         If tRet = eRetCode.ok Then
             AddLog("PostgreSQL.に接続しました.", True, False, True)
         Else
-            AddLog(tblDBlist(0), True, True, True)
+            AddLog(lstConnectLog(0), True, True, True)
         End If
         AddLog(infNPG.strHostName & " : " & infNPG.strDBname, False, False, True)
 

@@ -28,7 +28,7 @@ Partial Public Class frmMain
         Dim minfB As New minfServer
         Dim minfW As New minfServer
 
-        Dim strSQLTableName As String = ""
+        Dim strServerKey As String = ""
         Dim strServerDbName As String = ""
 
         Dim dtNow As DateTime = Now()
@@ -158,7 +158,7 @@ Partial Public Class frmMain
                 MDBCmd.ExecuteNonQuery()
             End If
 
-            ' Pass 0 handles server A and pass 1 handles server B. strSQLTableName becomes the
+            ' Pass 0 handles server A and pass 1 handles server B. strServerKey becomes the
             ' server_key "A" or "B" stored with every row.
             For WK_Cnt = 0 To 1
 
@@ -166,12 +166,12 @@ Partial Public Class frmMain
 
                 If WK_Cnt = 0 Then
                     WK_flgA = True
-                    strSQLTableName = "A"
+                    strServerKey = "A"
 
                     minfW = minfA
                 Else
                     WK_flgA = False
-                    strSQLTableName = "B"
+                    strServerKey = "B"
 
                     minfW = minfB
                 End If
@@ -321,7 +321,7 @@ Partial Public Class frmMain
                         MDBCmd.CommandText = strSQL
                         MDBCmd.Parameters.Clear()
                         MDBCmd.Parameters.AddWithValue("@matching_key", rMatchKey)
-                        MDBCmd.Parameters.AddWithValue("@server_key", strSQLTableName)
+                        MDBCmd.Parameters.AddWithValue("@server_key", strServerKey)
                         ' Nothing values are stored as empty strings.
                         MDBCmd.Parameters.AddWithValue("@server_name", If(minfW.strHostName, ""))
                         MDBCmd.Parameters.AddWithValue("@db_name", If(minfW.strDbName, ""))
@@ -361,7 +361,7 @@ Partial Public Class frmMain
 
                 MDBCmd.Parameters.Clear()
                 MDBCmd.Parameters.AddWithValue("@matching_key", rMatchKey)
-                MDBCmd.Parameters.AddWithValue("@server_keya", strSQLTableName)
+                MDBCmd.Parameters.AddWithValue("@server_keya", strServerKey)
 
                 ' Each branch must add exactly 10 values after server_keya, in column order, and
                 ' the inline port must sit between db_name and user_name. Pass 0 puts A first, and

@@ -137,7 +137,7 @@ Partial Public Class frmMain
 		If mbolShown = False Then
 			mbolShown = True
 			MessageOn(True, "In Progress...")
-			Call frmFileList_Resize(sender, e)
+			Call frmMain_Resize(sender, e)
 			Call GridIni()
 		End If
 		' Runs on every Shown, so the progress message never stays up after the first display.
@@ -150,7 +150,7 @@ Partial Public Class frmMain
 	''' Layout runs only after the first Shown, and Shown calls this directly once mbolShown is set.
 	''' Earlier Resize events during construction and Load are ignored.
 	''' </summary>
-	Private Sub frmFileList_Resize(sender As Object, e As System.EventArgs) Handles Me.Resize
+	Private Sub frmMain_Resize(sender As Object, e As System.EventArgs) Handles Me.Resize
 		If Not mbolShown Then
 			Exit Sub
 		End If

@@ -226,7 +226,7 @@ EXIT_PROC:
     ' * 備考      : 
     '****************************************************************************************************
     Private Sub objGridA_RowEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles objGridA.RowEnter
-        Dim mxISNO As String = ""
+        Dim strSearchKey As String = ""
 
         ' The flag stops this handler from starting a new search while the other grid's row is
         ' being selected.
@@ -237,9 +237,9 @@ EXIT_PROC:
 
         ' Both grids search by key A, so a row is paired with the row on the other side that has
         ' the same schema, table and field.
-        mxISNO = pIn2String(objGridA(COL_SEARCH_KEY_A, e.RowIndex).Value, False, "", False)
+        strSearchKey = pIn2String(objGridA(COL_SEARCH_KEY_A, e.RowIndex).Value, False, "", False)
 
-        Call pSelectGridRow(mxISNO, Me.objGridB, True)
+        Call pSelectGridRow(strSearchKey, Me.objGridB, True)
 
 EXIT_PROC:
         Me.mbolGridEventsRowEnter = False
@@ -253,7 +253,7 @@ EXIT_PROC:
     ' * 備考      : 
     '****************************************************************************************************
     Private Sub objGridB_RowEnter(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles objGridB.RowEnter
-        Dim mxISNO As String = ""
+        Dim strSearchKey As String = ""
 
 
         If Me.mbolGridEventsRowEnter = True Then GoTo EXIT_PROC
@@ -261,9 +261,9 @@ EXIT_PROC:
 
         mbolGridEventsRowEnter = True
 
-        mxISNO = pIn2String(objGridB(COL_SEARCH_KEY_A, e.RowIndex).Value, False, "", False)
+        strSearchKey = pIn2String(objGridB(COL_SEARCH_KEY_A, e.RowIndex).Value, False, "", False)
 
-        Call pSelectGridRow(mxISNO, Me.objGridA, True)
+        Call pSelectGridRow(strSearchKey, Me.objGridA, True)
 
 EXIT_PROC:
         Me.mbolGridEventsRowEnter = False
@@ -295,11 +295,11 @@ EXIT_PROC:
     Private Sub GridIni(ByVal objGrid As System.Windows.Forms.DataGridView)
         Dim strColNm As String = "A"
         Dim gra As System.Drawing.Graphics
-        Dim mFntSize As Integer = 10
+        Dim intFontSize As Integer = 10
         Dim FntBold As Boolean = False
         Dim FntFont As String = ""
 
-        If mFntSize = 0 Then mFntSize = 9
+        If intFontSize = 0 Then intFontSize = 9
 
         '-------------------------------------------------------------------------------
         ' 変数の初期化
@@ -331,7 +331,7 @@ EXIT_PROC:
         objGrid.RowCount = 0                    '行数をクリア
         objGrid.MultiSelect = False         '複数行選択は不可
         objGrid.SelectionMode = DataGridViewSelectionMode.FullRowSelect     '行単位で選択
-        objGrid.DefaultCellStyle.Font = New System.Drawing.Font(lblServerA.Font.FontFamily, CSng(mFntSize), System.Drawing.FontStyle.Regular)
+        objGrid.DefaultCellStyle.Font = New System.Drawing.Font(lblServerA.Font.FontFamily, CSng(intFontSize), System.Drawing.FontStyle.Regular)
         objGrid.EnableHeadersVisualStyles = False       'ヘッダーのデザインを読み込まない
         objGrid.ColumnHeadersDefaultCellStyle.BackColor = Me.BackColor          'Headerのテキストボックス領域の色
         objGrid.RowHeadersDefaultCellStyle.BackColor = Me.BackColor          'Rowのテキストボックス領域の色
