@@ -775,11 +775,6 @@ Partial Public Class frmMain
                         objGrid.Rows.Add("ROW_" & Format(intRow, mFORMAT_NUM5))
                         intRow = objGrid.RowCount - 1
 
-                        ' 配列数以上なら 終端に
-                        If intRow >= COL_LEN_STRING_MATCH Then
-                            intRow = intRow
-                        End If
-
                         infMatchTable = lstUnMatchTable(intIdx)
 
                         ' Type  不一致

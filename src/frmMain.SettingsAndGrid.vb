@@ -208,7 +208,7 @@ Partial Public Class frmMain
     Private Sub GridIni()
         Dim strTitle As String = "A"
         Dim objG As Graphics
-        Dim intFontSize As Integer = COL_LEN_STRING
+        Dim intFontSize As Integer = 10
         Dim bolWidthApt As Boolean = False
         Dim strTemp As String = ""
         If intFontSize = 0 Then intFontSize = 9

@@ -114,10 +114,10 @@ Partial Public Class frmMain
                     Do While rdr.Read()
                         strText = pIn2String(rdr("matching_key"), False, "", False)
 
-                        strText &= vbTab & pAddRightSpace(pIn2String(rdr("server_namea"), False, "", False), COL_LEN_STRING_MATCH)
-                        strText &= vbTab & pAddRightSpace(pIn2String(rdr("db_namea"), False, "", False), COL_LEN_STRING)
-                        strText &= vbTab & pAddRightSpace(pIn2String(rdr("server_nameb"), False, "", False), COL_LEN_STRING_MATCH)
-                        strText &= vbTab & pAddRightSpace(pIn2String(rdr("db_nameb"), False, "", False), COL_LEN_STRING)
+                        strText &= vbTab & pAddRightSpace(pIn2String(rdr("server_namea"), False, "", False), 15)
+                        strText &= vbTab & pAddRightSpace(pIn2String(rdr("db_namea"), False, "", False), 10)
+                        strText &= vbTab & pAddRightSpace(pIn2String(rdr("server_nameb"), False, "", False), 15)
+                        strText &= vbTab & pAddRightSpace(pIn2String(rdr("db_nameb"), False, "", False), 10)
                         strText &= vbTab & pIn2String(rdr("porta"), False, "", False)
                         strText &= vbTab & pIn2String(rdr("user_namea"), False, "", False)
                         strText &= vbTab & pIn2String(rdr("portb"), False, "", False)
@@ -292,7 +292,7 @@ Partial Public Class frmMain
 
                 '-- allcel width
                 objExcel.Cells.Select()
-                objExcel.Selection.Font.Size = COL_LEN_STRING
+                objExcel.Selection.Font.Size = 10
                 intRowX = intExcelRowEnd
 
                 objExcelSheet.Columns("A:" & strLastAlpha).Select()
@@ -465,7 +465,7 @@ Partial Public Class frmMain
     Private Sub SetListBoxToTextBoxDbSetting(ByVal strLine As String)
         Dim strCols() As String = strLine.Split(vbTab)
         ' A line without all the fields, such as the "No Serach Data" line, changes nothing.
-        If strCols.Length <= COL_LEN_STRING Then Exit Sub
+        If strCols.Length <= 10 Then Exit Sub
         Try
             Me.txtMATCHING_KEY.Text = strCols(0).Trim
             'production
@@ -479,7 +479,7 @@ Partial Public Class frmMain
             Me.txtNPGDbNameB.Text = strCols(4).Trim
             Me.txtNPGPortB.Text = pIn2Number(strCols(7)).ToString
             Me.txtNPGUserNameB.Text = strCols(8).Trim
-            Me.txtNPGPasswordB.Text = pBase64Decord(strCols(COL_LEN_STRING).Trim, "UTF-8")
+            Me.txtNPGPasswordB.Text = pBase64Decord(strCols(10).Trim, "UTF-8")
 
         Catch ex As Exception
 

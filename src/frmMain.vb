@@ -29,12 +29,6 @@ Partial Public Class frmMain
 
     Private mNpgSQLConn As New NpgsqlConnection
     Private mMDBConn As OleDbConnection
-    ''' <summary>
-    ''' The length comes from the COL_LEN_STRING column index (10), so renumbering that column also
-    ''' changes this padding.
-    ''' </summary>
-    Private mSPACE10 As String = Space(COL_LEN_STRING)
-    Private mSPACE100 As String = Space(100)
 
     Public pbolOpenFrmTableFields As Boolean = False
     Public pbolClearCombBox As Boolean = False
