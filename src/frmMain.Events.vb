@@ -200,8 +200,8 @@ Partial Public Class frmMain
         '位置セット
         panDBList.BringToFront()
         panDBList.Top = panServerA.Top
-        ' The list is placed 5 pixels to the right of the server A panel.
-        panDBList.Left = panServerA.Left + panServerA.Width + 5
+        ' The list is placed one interval to the right of the server A panel.
+        panDBList.Left = panServerA.Left + panServerA.Width + mINT_INTERVAL
 
         'lstDB へフォーカス
         lstDB.Focus()
@@ -224,7 +224,7 @@ Partial Public Class frmMain
         '位置セット
         panDBList.BringToFront()
         panDBList.Top = panServerB.Top
-        panDBList.Left = panServerB.Left + panServerB.Width + 5
+        panDBList.Left = panServerB.Left + panServerB.Width + mINT_INTERVAL
 
         'lstDB へフォーカス
         lstDB.Focus()
@@ -619,9 +619,9 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub cmdMin_Click(sender As Object, e As EventArgs) Handles cmdMin.Click
-        ' Fixed compact window size in pixels.
-        Me.Width = 925
-        Me.Height = 555
+        ' The compact size is the one Resize falls back to below the minimum.
+        Me.Width = mFORM_MIN_W + mINT_INTERVAL
+        Me.Height = mFORM_MIN_H + mINT_INTERVAL
     End Sub
 
     Private Sub chkViewTableInfo_CheckedChanged(sender As Object, e As EventArgs) Handles chkViewTableInfo.CheckedChanged

@@ -787,10 +787,10 @@ Partial Public Class frmMain
                             '------------------------------------
                             ' ServerA 色変
                             '------------------------------------
-                            objGrid(0, intRow).Style.BackColor = lblServerA.BackColor
-                            objGrid(1, intRow).Style.BackColor = lblServerA.BackColor
-                            objGrid(2, intRow).Style.BackColor = lblServerA.BackColor
-                            objGrid(3, intRow).Style.BackColor = lblServerA.BackColor
+                            objGrid(COL_NO, intRow).Style.BackColor = lblServerA.BackColor
+                            objGrid(COL_COMMENT, intRow).Style.BackColor = lblServerA.BackColor
+                            objGrid(COL_TABLE_TYPE, intRow).Style.BackColor = lblServerA.BackColor
+                            objGrid(COL_SCHEMA, intRow).Style.BackColor = lblServerA.BackColor
 
                         Else
                             '------------------------------------------------
@@ -799,35 +799,35 @@ Partial Public Class frmMain
                             '------------------------------------
                             ' ServerB 色変
                             '------------------------------------
-                            objGrid(0, intRow).Style.BackColor = lblServerB.BackColor
-                            objGrid(1, intRow).Style.BackColor = lblServerB.BackColor
-                            objGrid(2, intRow).Style.BackColor = lblServerB.BackColor
-                            objGrid(3, intRow).Style.BackColor = lblServerB.BackColor
+                            objGrid(COL_NO, intRow).Style.BackColor = lblServerB.BackColor
+                            objGrid(COL_COMMENT, intRow).Style.BackColor = lblServerB.BackColor
+                            objGrid(COL_TABLE_TYPE, intRow).Style.BackColor = lblServerB.BackColor
+                            objGrid(COL_SCHEMA, intRow).Style.BackColor = lblServerB.BackColor
 
                         End If
 
                         ' Column 0 is overwritten with the running row count, so the label given
                         ' to Add does not survive. For example, the seventh row in the grid shows
                         ' "007".
-                        objGrid(0, intRow).Value = objGrid.RowCount.ToString("000")
-                        objGrid(2, intRow).Value = pGetRelkindToFullName(infMatchTable.strRelkind)
-                        objGrid(3, intRow).Value = infMatchTable.strSchemaName
+                        objGrid(COL_NO, intRow).Value = objGrid.RowCount.ToString("000")
+                        objGrid(COL_TABLE_TYPE, intRow).Value = pGetRelkindToFullName(infMatchTable.strRelkind)
+                        objGrid(COL_SCHEMA, intRow).Value = infMatchTable.strSchemaName
 
                         ' Each cell holds two lines, side A on the first and side B on the second.
                         ' The columns with a B value use pCnvSpace0 on that value.
-                        objGrid(4, intRow).Value = infMatchTable.strHostNameA & ":" & infMatchTable.strAliasNameA & vbCrLf _
+                        objGrid(COL_SERVER, intRow).Value = infMatchTable.strHostNameA & ":" & infMatchTable.strAliasNameA & vbCrLf _
                                                      & infMatchTable.strHostNameB & ":" & infMatchTable.strAliasNameB
-                        objGrid(5, intRow).Value = infMatchTable.strDbNameA & vbCrLf _
+                        objGrid(COL_DB_NAME, intRow).Value = infMatchTable.strDbNameA & vbCrLf _
                                                     & infMatchTable.strDbNameB
-                        objGrid(6, intRow).Value = infMatchTable.strTableNameA & vbCrLf _
+                        objGrid(COL_TABLE_NAME, intRow).Value = infMatchTable.strTableNameA & vbCrLf _
                                                     & pCnvSpace0(infMatchTable.strTableNameB)
-                        objGrid(7, intRow).Value = infMatchTable.strFieldNameA & vbCrLf _
+                        objGrid(COL_FIELD_NAME, intRow).Value = infMatchTable.strFieldNameA & vbCrLf _
                                                     & pCnvSpace0(infMatchTable.strFieldNameB)
-                        objGrid(1, intRow).Value = infMatchTable.strComment
+                        objGrid(COL_COMMENT, intRow).Value = infMatchTable.strComment
 
-                        objGrid(8, intRow).Value = infMatchTable.infA.strTypeNm & vbCrLf _
+                        objGrid(COL_DATA_TYPE, intRow).Value = infMatchTable.infA.strTypeNm & vbCrLf _
                                                     & pCnvSpace0(infMatchTable.infB.strTypeNm)
-                        objGrid(9, intRow).Value = infMatchTable.infA.strNullTypeNm & vbCrLf _
+                        objGrid(COL_NULL, intRow).Value = infMatchTable.infA.strNullTypeNm & vbCrLf _
                                                     & pCnvSpace0(infMatchTable.infB.strNullTypeNm)
 
                         objGrid(COL_LEN_STRING, intRow).Value = infMatchTable.infA.intCharacterLength & vbCrLf _
@@ -850,12 +850,12 @@ Partial Public Class frmMain
                             ' Only attribute-mismatch rows reach this branch. Each differing
                             ' attribute gets a pink cell and a mark in its own match column.
                             If infMatchTable.infA.strTypeNm <> infMatchTable.infB.strTypeNm Then
-                                objGrid(8, intRow).Style.BackColor = Color.LightPink
+                                objGrid(COL_DATA_TYPE, intRow).Style.BackColor = Color.LightPink
                                 objGrid(COL_DATA_TYPE_MATCH, intRow).Value = pMSG_MARK_ON
                             End If
 
                             If infMatchTable.infA.strNullTypeNm <> infMatchTable.infB.strNullTypeNm Then
-                                objGrid(9, intRow).Style.BackColor = Color.LightPink
+                                objGrid(COL_NULL, intRow).Style.BackColor = Color.LightPink
                                 objGrid(COL_NULL_MATCH, intRow).Value = pMSG_MARK_ON
                             End If
 
@@ -868,7 +868,7 @@ Partial Public Class frmMain
                             ' Data numeric が異なる
                             If infMatchTable.infA.intNumericPrecision <> infMatchTable.infB.intNumericPrecision Then
                                 objGrid(COL_LEN_ALL, intRow).Style.BackColor = Color.LightPink
-                                objGrid(16, intRow).Value = pMSG_MARK_ON
+                                objGrid(COL_LEN_ALL_MATCH, intRow).Value = pMSG_MARK_ON
                             End If
 
                             ' Data Scale が異なる

@@ -278,20 +278,19 @@ Partial Public Class frmMain
 
         '=========================
         '列のセット
-        Me.objGrid.Columns.Add("COL_" & 0.ToString, "No.") 'No
-        ' Columns are added in index order, so each column's Index equals the number in its name
-        ' and the COL_ constants. The Select Case below and the Frozen index rely on that order,
-        ' including the literal 16 between the constants 15 and 17.
-        Me.objGrid.Columns.Add("COL_" & 1.ToString, "COMMENT")
-        Me.objGrid.Columns.Add("COL_" & 2.ToString, "TYPE")
-        Me.objGrid.Columns.Add("COL_" & 3.ToString, "SCHEMA")
-        Me.objGrid.Columns.Add("COL_" & 4.ToString, "SERVER_NAM")
-        Me.objGrid.Columns.Add("COL_" & 5.ToString, "DB_NAME")
-        Me.objGrid.Columns.Add("COL_" & 6.ToString, "TABLE_NAME")
+        Me.objGrid.Columns.Add("COL_" & COL_NO.ToString, "No.") 'No
+        ' Columns are added in index order, so each column's Index equals its COL_ constant, which
+        ' the Select Case below and the Frozen column rely on.
+        Me.objGrid.Columns.Add("COL_" & COL_COMMENT.ToString, "COMMENT")
+        Me.objGrid.Columns.Add("COL_" & COL_TABLE_TYPE.ToString, "TYPE")
+        Me.objGrid.Columns.Add("COL_" & COL_SCHEMA.ToString, "SCHEMA")
+        Me.objGrid.Columns.Add("COL_" & COL_SERVER.ToString, "SERVER_NAM")
+        Me.objGrid.Columns.Add("COL_" & COL_DB_NAME.ToString, "DB_NAME")
+        Me.objGrid.Columns.Add("COL_" & COL_TABLE_NAME.ToString, "TABLE_NAME")
 
-        Me.objGrid.Columns.Add("COL_" & 7.ToString, "FIELD_NAME")
-        Me.objGrid.Columns.Add("COL_" & 8.ToString, "DATA_TYPE")
-        Me.objGrid.Columns.Add("COL_" & 9.ToString, "NULL")
+        Me.objGrid.Columns.Add("COL_" & COL_FIELD_NAME.ToString, "FIELD_NAME")
+        Me.objGrid.Columns.Add("COL_" & COL_DATA_TYPE.ToString, "DATA_TYPE")
+        Me.objGrid.Columns.Add("COL_" & COL_NULL.ToString, "NULL")
         Me.objGrid.Columns.Add("COL_" & COL_LEN_STRING.ToString, "STRING" & vbNewLine & "Length")
         Me.objGrid.Columns.Add("COL_" & COL_LEN_ALL.ToString, "ALL" & vbNewLine & "Length")
         Me.objGrid.Columns.Add("COL_" & COL_LEN_SCALE.ToString, "SCALE" & vbNewLine & "Length")
@@ -300,7 +299,7 @@ Partial Public Class frmMain
         Me.objGrid.Columns.Add("COL_" & COL_NULL_MATCH.ToString, "NULL" & vbNewLine & "MATCH")
         Me.objGrid.Columns.Add("COL_" & COL_LEN_STRING_MATCH.ToString, "LEN_STRING" & vbNewLine & "MATCH")
 
-        Me.objGrid.Columns.Add("COL_" & 16.ToString, "LEN_ALL" & vbNewLine & "MATCH")
+        Me.objGrid.Columns.Add("COL_" & COL_LEN_ALL_MATCH.ToString, "LEN_ALL" & vbNewLine & "MATCH")
 
         Me.objGrid.Columns.Add("COL_" & COL_LEN_SCALE_MATCH.ToString, "LEN_SCALE" & vbNewLine & "MATCH")
 
@@ -322,42 +321,41 @@ Partial Public Class frmMain
             C.CellTemplate.Style.WrapMode = DataGridViewTriState.True
 
             Select Case C.Index
-                Case 0 'No
+                Case COL_NO 'No
                     ' Widths are whole multiples of the width of "A" in the form font, so 5 here
                     ' means about five characters wide.
                     C.Width = objG.MeasureString(strTitle, Font).Width * 5
                     C.CellTemplate.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
                     C.SortMode = DataGridViewColumnSortMode.Automatic
-                Case 1 'COMMENT
+                Case COL_COMMENT 'COMMENT
                     C.Width = objG.MeasureString(strTitle, Font).Width * 15
                     C.CellTemplate.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
                     C.CellTemplate.Style.WrapMode = DataGridViewTriState.True
-                Case 2 'TYPE
+                Case COL_TABLE_TYPE 'TYPE
                     C.Width = objG.MeasureString(strTitle, Font).Width * 5
                     C.CellTemplate.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
                     C.SortMode = DataGridViewColumnSortMode.Automatic
-                Case 4 'SERVER_NAME
+                Case COL_SERVER 'SERVER_NAME
                     C.Width = objG.MeasureString(strTitle, Font).Width * 10
                     C.CellTemplate.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
                     C.CellTemplate.Style.WrapMode = DataGridViewTriState.True
-                Case 5 'DB_NAME
+                Case COL_DB_NAME 'DB_NAME
                     C.Width = objG.MeasureString(strTitle, Font).Width * 7
                     C.CellTemplate.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
                     C.SortMode = DataGridViewColumnSortMode.Automatic
-                Case 3 'SCHEMA
+                Case COL_SCHEMA 'SCHEMA
                     C.Width = objG.MeasureString(strTitle, Font).Width * 5
                     C.CellTemplate.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
-                Case 6, 7
+                Case COL_TABLE_NAME, COL_FIELD_NAME
                     C.Width = objG.MeasureString(strTitle, Font).Width * 15
                     C.CellTemplate.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
-                Case 8 'DATA_TYPE
+                Case COL_DATA_TYPE 'DATA_TYPE
                     C.SortMode = DataGridViewColumnSortMode.NotSortable
                     C.Width = objG.MeasureString(strTitle, Font).Width * 10
                     C.CellTemplate.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
-                Case 9 'NULL
+                Case COL_NULL 'NULL
                     C.Width = objG.MeasureString(strTitle, Font).Width * 4
                     C.CellTemplate.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
-                ' Index 16 is not listed here and falls through to Case Else.
                 Case COL_LEN_STRING, COL_LEN_ALL, COL_LEN_SCALE
                     C.SortMode = DataGridViewColumnSortMode.NotSortable
                     C.Width = objG.MeasureString(strTitle, Font).Width * 5
@@ -378,7 +376,7 @@ Partial Public Class frmMain
 
         '-----------------------------------
         'Columns Free Set.
-        Me.objGrid.Columns(4).Frozen = True
+        Me.objGrid.Columns(COL_SERVER).Frozen = True
 
         objG.Dispose()
         pDoevents()

@@ -225,7 +225,7 @@ Partial Public Class frmMain
 
                 For intRow = 0 To Me.objGrid.RowCount - 1
                     Me.objProgressBar.Value = intRow
-                    Me.lblMessageStatus.Text = " " & pIn2String(Me.objGrid.Item(0, intRow).Value, False, "", False) & " " & pIn2String(Me.objGrid.Item(4, intRow).Value, False, "", False).Replace(vbNewLine, " ")
+                    Me.lblMessageStatus.Text = " " & pIn2String(Me.objGrid.Item(COL_NO, intRow).Value, False, "", False) & " " & pIn2String(Me.objGrid.Item(COL_SERVER, intRow).Value, False, "", False).Replace(vbNewLine, " ")
                     pDoevents()
 
                     '-- Column Loop
@@ -278,7 +278,7 @@ Partial Public Class frmMain
                         objExcelSheet.Range("K" & intExcelRowEnd.ToString()).Select()
                         pDrawBackColorLitePink(objExcel)
                     End If
-                    If pIn2String(Me.objGrid.Item(16, intRow).Value, False, "", False).Length > 0 Then
+                    If pIn2String(Me.objGrid.Item(COL_LEN_ALL_MATCH, intRow).Value, False, "", False).Length > 0 Then
                         objExcelSheet.Range("L" & intExcelRowEnd.ToString()).Select()
                         pDrawBackColorLitePink(objExcel)
                     End If
@@ -441,7 +441,7 @@ Partial Public Class frmMain
             End If
 
         End If
-        Me.objGrid.Item(0, 0).Selected = True
+        Me.objGrid.Item(COL_NO, 0).Selected = True
         Me.objGrid.FirstDisplayedScrollingRowIndex = 0
         mbolPutExcel = False
 

@@ -19,7 +19,7 @@ Partial Public Class frmMain
     Private Const mFORM_MIN_W As Integer = 920
     Private Const mFORM_MIN_H As Integer = 550
     ''' <summary>
-    ''' Gap in pixels between controls and the form edges, used throughout the Resize layout.
+    ''' Gap in pixels between controls and the form edges.
     ''' </summary>
     Private Const mINT_INTERVAL As Integer = 5
     Private Const mFORMAT_NUM5 As String = "00000"

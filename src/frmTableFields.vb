@@ -908,10 +908,10 @@ EXIT_PROC:
 
             ' Eight slots, indexes 0 to 7, hold the visible columns No. through LENGTH. The hidden
             ' search key columns 8 and 9 are not exported.
-            ReDim objSheets(7)              '表のカラム エクセルの項目の数
+            ReDim objSheets(COL_FIELD_LENGTH)              '表のカラム エクセルの項目の数
 
             'Sheet分ループ
-            intColEnd = 7
+            intColEnd = COL_FIELD_LENGTH
             For inii As Integer = 0 To 1
                 ' Grid B is written to the sheet the new book opens with. Sheets.Add with no
                 ' argument inserts the new sheet before the active one, so the A sheet ends up to
