@@ -24,8 +24,6 @@ Module basAccessDBCompact
         Dim pSource, pTemp, pBackup As String
         Dim pConnectionObj As System.Data.OleDb.OleDbConnection = Nothing
         Dim pTables As DataTable = Nothing
-        Dim pTemp2 As String = ""
-        Dim i As Int32 = 0
         Dim intTableCount As Integer = 0
         Dim bolExistsData As Boolean = False
 

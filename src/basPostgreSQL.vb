@@ -194,7 +194,6 @@ Module basPostgreSQL
 		Dim intPos As Integer = 0
 		Dim strTitle As String = ""
 		Dim strValue As String = ""
-		Dim bolVal As Boolean = False
 		Dim indVal As Double = 0
 		Dim lngCntItem As Integer = 0
 
@@ -259,11 +258,6 @@ Module basPostgreSQL
 							' 5432" carries a leading space.
 							strTitle = Mid(strReadText, 1, intPos)
 							strValue = Mid(strReadText, intPos + 1)
-							If UCase(strValue) = "TRUE" Then
-								bolVal = True
-							Else
-								bolVal = False
-							End If
 							indVal = basComm.pIn2Number(strValue)
 							Select Case strTitle
 								Case "HOST_NAME:"
@@ -486,7 +480,6 @@ Module basPostgreSQL
 
 		'テーブル名からフィールド情報を取得
 		pNPGTableNmToFieldInfo = basComm.eRetCode.failed
-		Dim strMsg As String = ""
 		Dim NpgCmd As New NpgsqlCommand
 		Dim NpgDr As NpgsqlDataReader = Nothing
 		Dim strSQL As String = ""
@@ -596,7 +589,6 @@ Module basPostgreSQL
 		Dim iTable As Integer = 0
 		Dim iMain As Integer = 0
 		Dim iLog As Integer = 0
-		Dim strTableLast1 As String = ""
 		Dim intErrCnt As Integer = 0
 		Dim strSpc5 As String = Space(5)
 

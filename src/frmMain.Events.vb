@@ -433,18 +433,18 @@ Partial Public Class frmMain
                 ' name is compared ignoring case, and any error while closing is ignored.
                 Try
                     Dim bolF_Form As Boolean = False
-                    Dim frmTableFields As New Form
+                    Dim objFrm As Form = Nothing
 
                     For Each f As Form In Application.OpenForms
                         If f.Name.ToLower = "frmtablefields" Then
                             bolF_Form = True
-                            frmTableFields = f
+                            objFrm = f
                             Exit For
                         End If
                     Next
                     If bolF_Form = True Then
-                        frmTableFields.Close()
-                        frmTableFields.Dispose()
+                        objFrm.Close()
+                        objFrm.Dispose()
                     End If
                 Catch ex As Exception
 
@@ -693,7 +693,7 @@ Partial Public Class frmMain
                 '処理中メッセージ
                 Call MessageOn(True, "Check Matching ..." & arrStr(0).Trim)
 
-                pRetVal = MDBMatchingList(arrStr(0).ToString, False)
+                pRetVal = MDBMatchingList(arrStr(0), False)
                 If pRetVal = eRetCode.ok Then
                     Continue For
                 End If
@@ -955,10 +955,6 @@ DoubleClickEnd:
             Dim strCol1 As String = pIn2String(objGrid(COL_SEARCH_KEY_A, e.RowIndex).Value(), False, "", False)
             Dim strCol2 As String = pIn2String(objGrid(COL_SEARCH_KEY_B, e.RowIndex).Value(), False, "", False)
 
-            Dim strOldItem As String = ""
-            Dim lngMaxTextLen As Integer = 0
-            Dim bolCompareOK As Boolean = False
-
 
             ' When the A and B keys are equal, both grids are selected with False. When they
             ' differ, True is passed.
@@ -1036,8 +1032,6 @@ RowEnterEnd:
         Dim strUserName As String = ""
         Dim strPassword As String = ""
         Dim strDbName As String = ""
-        Dim objConnBuilder As New Npgsql.NpgsqlConnectionStringBuilder
-        Dim strConn As String = ""
         Dim txtHostName As TextBox = txtNPGHostNameA
         Dim txtPort As TextBox = txtNPGPortA
         Dim txtUserName As TextBox = txtNPGUserNameA

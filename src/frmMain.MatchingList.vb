@@ -278,11 +278,6 @@ Partial Public Class frmMain
 
                                 infMatchTable.strComment = "-"
 
-                                ' デバッグ
-                                If infMatchTable.strTableNameA = "dt_error_denpyo" Then
-                                    infMatchTable.strTableNameA = infMatchTable.strTableNameA
-                                End If
-
                                 ' A table-level row has no column attributes. "-" and 0 are filled
                                 ' in so the grid cells show a dash or zero and not leftovers from
                                 ' an earlier row.
@@ -458,11 +453,6 @@ Partial Public Class frmMain
                                 infMatchTable.strRelkind = pGetRelkindToFullName(pIn2String(myReader("relkind"), False, "", False))
                                 infMatchTable.strSchemaName = pIn2String(myReader("schema_name"), False, "", False)
                                 infMatchTable.strTableNameA = pIn2String(myReader("table_nameA"), False, "", False)
-
-                                ' デバッグ
-                                If infMatchTable.strTableNameA = "dt_error_denpyo" Then
-                                    infMatchTable.strTableNameA = pIn2String(myReader("table_nameA"), False, "", False)
-                                End If
 
                                 infMatchTable.strTableNameB = pIn2String(myReader("table_nameB"), False, "", False)
                                 infMatchTable.strFieldNameA = pIn2String(myReader("column_nameA"), False, "", False)
@@ -956,7 +946,6 @@ Partial Public Class frmMain
         mbolGridRead = False
 
         ' Reached with the result still failed unless the grid held rows after a successful run.
-        Exit Function
 
     End Function
 

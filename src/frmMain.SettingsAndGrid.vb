@@ -40,7 +40,6 @@ Partial Public Class frmMain
         Dim strPathFile As String = ""
         Dim strTemp As String
         Dim inti As Integer = 0
-        Dim dblTemp As Double = 0
         Dim strName As String
         Dim strValue As String = ""
         Dim dblValue As Double = 0
@@ -209,8 +208,6 @@ Partial Public Class frmMain
         Dim strTitle As String = "A"
         Dim objG As Graphics
         Dim intFontSize As Integer = 10
-        Dim bolWidthApt As Boolean = False
-        Dim strTemp As String = ""
         If intFontSize = 0 Then intFontSize = 9
         '初期処理.
         If mbolGridEventsIni = True Then Exit Sub
@@ -392,7 +389,6 @@ Partial Public Class frmMain
         ' failed is only the starting value. The result of pNPGDbConnection replaces it and is
         ' what the caller receives.
         Dim tRet As eRetCode = eRetCode.failed
-        Dim strTemp As String = ""
         Dim infNPG As pinfDbSetting = New pinfDbSetting
         Dim strConnString As String = ""
         Dim lstConnectLog As New List(Of String)

@@ -41,7 +41,6 @@ Partial Public Class frmMain
         Dim strMSG As String = ""
         Dim intCounter As Integer = 0
         Dim cmd As New OleDbCommand
-        Dim rdr As OleDbDataReader = Nothing
         Dim strSQL As String = ""
         pRetVal = MDBConnect(mMDBConn, "")
         If pRetVal = eRetCode.failed Then Exit Function
@@ -172,13 +171,11 @@ Partial Public Class frmMain
         Dim strPath_FileNameOutput As String = pAdd_PathFileNet(strPathDesktop, strFileName)
 
         Dim sngColWidth As Single = 0
-        Dim sngAllColWidth As Single = 0
 
         Dim objCell As DataGridViewCell = Nothing
         Dim objCellColor As Color = Nothing
         Dim strValue As String = ""
         Dim objExcelArray() As Object = Nothing
-        Dim intLenString As Integer = 0
 
         Dim bolCreateObj As Boolean = False
         Dim bolBook As Boolean = False
@@ -234,7 +231,7 @@ Partial Public Class frmMain
 
                         If intRow = 0 Then
                             With objExcelSheet.Cells(intExcelRow, intColX)
-                                .value = pIn2String(Me.objGrid.Columns.Item(intColCnt).HeaderText.ToString, False, "", False)
+                                .value = pIn2String(Me.objGrid.Columns.Item(intColCnt).HeaderText, False, "", False)
                             End With
                         End If
 

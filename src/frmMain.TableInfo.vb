@@ -482,7 +482,7 @@ NPGTableInfo_NextServer:
 
                 MDBCmd.CommandText = strSQL
                 MDBCmd.Parameters.Clear()
-                MDBCmd.Parameters.AddWithValue("@server_name", minfServerW.strHostName.ToString)
+                MDBCmd.Parameters.AddWithValue("@server_name", minfServerW.strHostName)
                 MDBCmd.ExecuteNonQuery()
             Next
             AddLog(" + Add M_SERVER", False, False, True)
@@ -553,8 +553,6 @@ NPGTableInfo_Exit:
 
         Dim strFileFolder As String = pGetPathAppSetting()
 
-        Dim flgPJDB As Boolean = False
-
         Dim strFilePathPJDB As String = pAdd_PathFileNet(strFileFolder, mFILE_MDB)
 
         pRetVal = pChk_File(strFilePathPJDB)
@@ -577,18 +575,13 @@ NPGTableInfo_Exit:
             End If
         End If
 
-        ' flgPJDB is always True at this point, so the connection is always made to the
-        ' settings-folder copy.
-        flgPJDB = True
+        ' The connection is always made to the settings-folder copy.
+        pRetVal = pOLEDBConnectDB(strFilePathPJDB, MDBConn, "", "", False, "")
+        If pRetVal = eRetCode.failed Then
+            rMsg = "Database connection failed.."
+            rMsg &= vbCrLf & "Contact the system administrator."
 
-        If flgPJDB = True Then
-            pRetVal = pOLEDBConnectDB(strFilePathPJDB, MDBConn, "", "", False, "")
-            If pRetVal = eRetCode.failed Then
-                rMsg = "Database connection failed.."
-                rMsg &= vbCrLf & "Contact the system administrator."
-
-                Exit Function
-            End If
+            Exit Function
         End If
 
         MDBConnect = eRetCode.ok

@@ -155,14 +155,12 @@ Partial Public Class frmMain
 		End If
 
 		Dim lSize As System.Drawing.Size = Me.ClientSize
-		Dim lngLeft As Integer = 0
-		Dim lngInterval As Integer = mINT_INTERVAL
 
 		If lSize.Width < mFORM_MIN_W Or lSize.Height < mFORM_MIN_H Then
             '比率計算をすると「ちらつき」が発生するので、最低サイズ以下の場合は、最低サイズを表示
             ' Only the direction below its minimum is reset, so the other can still change.
-            If lSize.Width < mFORM_MIN_W Then Me.Width = mFORM_MIN_W + lngInterval
-			If lSize.Height < mFORM_MIN_H Then Me.Height = mFORM_MIN_H + lngInterval
+            If lSize.Width < mFORM_MIN_W Then Me.Width = mFORM_MIN_W + mINT_INTERVAL
+			If lSize.Height < mFORM_MIN_H Then Me.Height = mFORM_MIN_H + mINT_INTERVAL
             ' Setting Width and Height raises Resize again. ClientSize is re-read so the rest of
             ' this pass uses the size actually applied.
             lSize = Me.ClientSize
@@ -170,16 +168,16 @@ Partial Public Class frmMain
 
         ' Keeps the log panel just above the status strip with one interval of gap, following the
         ' bottom edge as the form grows or shrinks.
-        panLog.Top = lSize.Height - panLog.Height - objStatus.Height - lngInterval
+        panLog.Top = lSize.Height - panLog.Height - objStatus.Height - mINT_INTERVAL
 
         objGrid.Height = lSize.Height - objGrid.Top - objStatus.Height
-		objGrid.Width = lSize.Width - objGrid.Left - lngInterval
+		objGrid.Width = lSize.Width - objGrid.Left - mINT_INTERVAL
         ' Buttons are right-aligned from the edge inward: Close, then Excel, then Min, each one
         ' interval apart. With a client width of 1000, a Close width of 75 and an interval of 5,
         ' Close.Left is 920.
-        cmdClose.Left = lSize.Width - cmdClose.Width - lngInterval
-        cmdExcel.Left = cmdClose.Left - cmdExcel.Width - lngInterval
-        cmdMin.Left = cmdExcel.Left - cmdMin.Width - lngInterval
+        cmdClose.Left = lSize.Width - cmdClose.Width - mINT_INTERVAL
+        cmdExcel.Left = cmdClose.Left - cmdExcel.Width - mINT_INTERVAL
+        cmdMin.Left = cmdExcel.Left - cmdMin.Width - mINT_INTERVAL
 
     End Sub
 #End Region

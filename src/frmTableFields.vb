@@ -106,10 +106,6 @@ Public Class frmTableFields
         If Me.WindowState = FormWindowState.Minimized Then Exit Sub
 
         Dim objSize As System.Drawing.Size
-        Dim intBorder As Integer = 0
-
-        Dim mintInterval As Integer = mINT_INTERVAL
-
         With Me
             objSize = .ClientSize            'フォーム内部のクライアントサイズをオブジェクト変数へコピー
 
@@ -117,24 +113,24 @@ Public Class frmTableFields
             ' only in the direction that is below its minimum, so the other can still change.
             ' ClientSize is read again so the layout below uses the size that was applied.
             If objSize.Width < mFORM_MIN_W Or objSize.Height < mFORM_MIN_H Then      'フォームの最小サイズ以下になった場合
-                If objSize.Width < mFORM_MIN_W Then .Width = mFORM_MIN_W + mintInterval
-                If objSize.Height < mFORM_MIN_H Then .Height = mFORM_MIN_H + mintInterval
+                If objSize.Width < mFORM_MIN_W Then .Width = mFORM_MIN_W + mINT_INTERVAL
+                If objSize.Height < mFORM_MIN_H Then .Height = mFORM_MIN_H + mINT_INTERVAL
                 objSize = .ClientSize            'フォーム内部のクライアントサイズをオブジェクト変数へコピー
             End If
 
             'objGridの高さを見直す。
-            objGridA.Height = ((objSize.Height - objGridA.Top - objStatus.Height) / 2) - (mintInterval * 2)
+            objGridA.Height = ((objSize.Height - objGridA.Top - objStatus.Height) / 2) - (mINT_INTERVAL * 2)
             objGridA.Width = objSize.Width - (objGridA.Left * 2)
 
-            objGridB.Top = objGridA.Top + objGridA.Height + mintInterval
+            objGridB.Top = objGridA.Top + objGridA.Height + mINT_INTERVAL
             objGridB.Height = objGridA.Height
             objGridB.Width = objGridA.Width
 
 
             '右よせ
-            cmdClose.Left = objSize.Width - cmdClose.Width - mintInterval
-            cmdExcel.Left = cmdClose.Left - cmdExcel.Width - mintInterval
-            cmdMin.Left = cmdExcel.Left - cmdMin.Width - mintInterval
+            cmdClose.Left = objSize.Width - cmdClose.Width - mINT_INTERVAL
+            cmdExcel.Left = cmdClose.Left - cmdExcel.Width - mINT_INTERVAL
+            cmdMin.Left = cmdExcel.Left - cmdMin.Width - mINT_INTERVAL
 
         End With
 
@@ -180,7 +176,6 @@ Public Class frmTableFields
         End If
 
 
-PUT_EXCEL:
         Call MessageOn(True, "Put Excel ...")
 
         pRetVal = PutExcel()
@@ -188,7 +183,6 @@ PUT_EXCEL:
 PUT_EXCEL_EXIT:
         Call MessageOn(False, "Serverb. Connecting...")
 
-EXIT_PROC:
         Me.mbolEvents = False
     End Sub
 
@@ -296,8 +290,6 @@ EXIT_PROC:
         Dim strColNm As String = "A"
         Dim gra As System.Drawing.Graphics
         Dim intFontSize As Integer = 10
-        Dim FntBold As Boolean = False
-        Dim FntFont As String = ""
 
         If intFontSize = 0 Then intFontSize = 9
 
@@ -400,7 +392,6 @@ EXIT_PROC:
 
             End Select
 
-SEARCH_NEXT_COLUMN:
         Next
 
         ' Freezing a DataGridView column also freezes every column to its left, so No. through
@@ -435,13 +426,12 @@ SEARCH_NEXT_COLUMN:
     Private Function MDBGetTableInfo(ByVal strMatchKey As String) As eRetCode
         Dim rtn As eRetCode = eRetCode.failed
         Dim strMsg As String = ""
-        Dim strErrInfo As String = ""
         Dim inii As Integer = 0
         Dim intDataRowCnt As Integer = 0
 
-        Dim objGrid As New DataGridView        '比較対象のGrid
-        Dim objCmbSchema As New System.Windows.Forms.ComboBox        '比較対象のGrid
-        Dim objLabel As New Label
+        Dim objGrid As DataGridView = Nothing        '比較対象のGrid
+        Dim objCmbSchema As System.Windows.Forms.ComboBox = Nothing        'スキーマの選択肢
+        Dim objLabel As Label = Nothing
 
         Dim strOrg As String = ""
         Dim strSchema_Key As String = ""        'スキーマのキー A or B
@@ -842,12 +832,9 @@ EXIT_PROC:
         Dim strPath_target_File As String = pAdd_PathFileNet(strPath_target, strPath_Excel)           'ファイルの移動コピー先 ファイル名
 
         Dim fltColMoto As Single = 0
-        Dim fltColNew As Single = 0
 
         Dim strWk As String = ""
         Dim objSheets() As Object = Nothing          '1行分の値
-
-        Dim inc As Integer = 0
 
         Dim bolXlsStarte As Boolean = False     'Excel Start flg
         Dim bolXlsNewBook As Boolean = False     'Excel NewBook flg
@@ -951,7 +938,7 @@ EXIT_PROC:
                         intColWK = intCol + 1
                         'ヘッダーの項目名コピー
                         If intRow = 0 Then      '初回のみ
-                            objXlsSheet.Cells(intRowStt, intColWK).value = pIn2String(objGrid.Columns(intCol).HeaderText.ToString, False, "", False)         'Gridのヘッダー
+                            objXlsSheet.Cells(intRowStt, intColWK).value = pIn2String(objGrid.Columns(intCol).HeaderText, False, "", False)         'Gridのヘッダー
                         End If
                         'データの取り出し
                         strWk = pIn2String(objGrid(intCol, intRow).Value, False, "", False)       'Gridのセルの値
@@ -1078,7 +1065,6 @@ EXIT_PROC:
 
                 End With
 
-NEXT_STT:
             Next
 
             objXls.Calculation = Microsoft.Office.Interop.Excel.XlCalculation.xlCalculationAutomatic    '再計算：自動 
