@@ -6,30 +6,6 @@ Imports valriNia.basComm
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    '----------------------------------------
-    'PostgreSQL Routine.
-    '----------------------------------------
-    'Npg SQL Connection.
-
-    'Grid Column Definition.
-    '文字列の長さ
-
-    '全体の長さ
-
-    '小数点より下の桁数
-
-    'データタイプの一致
-
-    'NULLの状態の一致
-
-    '文字列の長さの一致
-
-    '小数点より下の桁数
-
-    '検索キー（A）
-
-    '検索キー（B）
-
     ''' <summary>
     ''' データの初期表データ入力
     ''' </summary>

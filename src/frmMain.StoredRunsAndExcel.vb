@@ -8,8 +8,6 @@ Imports Npgsql
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    '-- Grid Columns
-
     'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
     <System.Diagnostics.DebuggerNonUserCode()>
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
@@ -21,8 +19,6 @@ Partial Public Class frmMain
             MyBase.Dispose(disposing)
         End Try
     End Sub
-
-    'Windows フォーム デザイナーで必要です。
 
     '******************************************************************************
     'Purpose: Delete Data

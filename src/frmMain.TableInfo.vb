@@ -176,7 +176,7 @@ Partial Public Class frmMain
                     minfW = minfB
                 End If
 
-                '--- ÉTÅ[ÉoÅ[/DBñºÇï\é¶ ------------
+                '--- サーバー/DB名を表示 ------------
                 strServerDbName = minfW.strHostName & " : " & minfW.strDbName
                 pShowMessageLabel(Me, lblMessage, True, strServerDbName, 3)
                 AddLog("Connect PostgreSQL Server " & strServerDbName, False, False, True)
@@ -534,7 +534,7 @@ NPGTableInfo_Exit:
     End Sub
 
     ''' <summary>
-    ''' PostgreSQLëŒè€âÔàıêÿä¿¡DBÇäJÇ≠
+    ''' Opens the matching store (postgreSQLMatching.mdb in the settings folder).
     ''' </summary>
     ''' <param name="MDBConn"></param>
     ''' <returns>eRetCode</returns>
@@ -557,7 +557,7 @@ NPGTableInfo_Exit:
 
         pRetVal = pChk_File(strFilePathPJDB)
         If pRetVal = eRetCode.failed Then
-            ' Èßˆ⁄ëŒè€Ç»Çµ
+            ' No copy in the settings folder yet: the file beside the program is moved there.
             pRetVal = pChk_File(strFilePathDB)
             If pRetVal = eRetCode.failed Then
                 Exit Function

@@ -27,6 +27,10 @@ Partial Public Class frmMain
 
     Private mbolServerASelect As Boolean = False
 
+    '----------------------------------------
+    'PostgreSQL Routine.
+    '----------------------------------------
+    'Npg SQL Connection.
     Private mNpgSQLConn As New NpgsqlConnection
     Private mMDBConn As OleDbConnection
 
@@ -38,6 +42,7 @@ Partial Public Class frmMain
     Private Const mMSG_UNMATCH_FIELD As String = "Field"
     Private Const mMSG_UNMATCH_TYPE As String = "Type"
 
+    'Grid Column Definition.
     ''' <summary>
     ''' Column indexes into objGrid, contiguous from 0 to 19. Code that addresses cells by these
     ''' values depends on this order.
@@ -52,17 +57,18 @@ Partial Public Class frmMain
     Private Const COL_FIELD_NAME As Integer = 7
     Private Const COL_DATA_TYPE As Integer = 8
     Private Const COL_NULL As Integer = 9
-    Private Const COL_LEN_STRING As Integer = 10
-    Private Const COL_LEN_ALL As Integer = 11
-    Private Const COL_LEN_SCALE As Integer = 12
-    Private Const COL_DATA_TYPE_MATCH As Integer = 13
-    Private Const COL_NULL_MATCH As Integer = 14
-    Private Const COL_LEN_STRING_MATCH As Integer = 15
+    Private Const COL_LEN_STRING As Integer = 10 '文字列の長さ
+    Private Const COL_LEN_ALL As Integer = 11 '全体の長さ
+    Private Const COL_LEN_SCALE As Integer = 12 '小数点より下の桁数
+    Private Const COL_DATA_TYPE_MATCH As Integer = 13 'データタイプの一致
+    Private Const COL_NULL_MATCH As Integer = 14 'NULLの状態の一致
+    Private Const COL_LEN_STRING_MATCH As Integer = 15 '文字列の長さの一致
     Private Const COL_LEN_ALL_MATCH As Integer = 16
-    Private Const COL_LEN_SCALE_MATCH As Integer = 17
-    Private Const COL_SEARCH_KEY_A As Integer = 18
-    Private Const COL_SEARCH_KEY_B As Integer = 19
+    Private Const COL_LEN_SCALE_MATCH As Integer = 17 '小数点より下の桁数の一致
+    Private Const COL_SEARCH_KEY_A As Integer = 18 '検索キー（A）
+    Private Const COL_SEARCH_KEY_B As Integer = 19 '検索キー（B）
 
+    'Windows フォーム デザイナーで必要です。
     Private components As System.ComponentModel.IContainer
 
 #Region "コンストラクタ"
