@@ -93,7 +93,6 @@ Module basPostgreSQL
 	''' process.
 	''' </summary>
 	Private mbolSQLPut As Boolean = False
-	Private mMSG_APP As String = ""
 
 	Public Function pNPGDbConnection(ByVal infDb As basComm.pinfDbSetting, _
 									ByRef rNpgConn As NpgsqlConnection, _

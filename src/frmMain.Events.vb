@@ -400,7 +400,7 @@ Partial Public Class frmMain
             strMsgTitle = ""
             intRetVal = MsgBoxResult.No
 
-            Dim strTableInfo As String = ""
+            Dim strMatchingKey As String = ""
 
             '同一チェック
             If strDbA = strDbB Then
@@ -450,15 +450,15 @@ Partial Public Class frmMain
 
                 End Try
 
-                ' The strTableInfo variable is then passed to MDBMatchingList as the matching key.
-                pRetVal = NPGTableInfo(strTableInfo)
+                ' NPGTableInfo sets the new matching key, which MDBMatchingList then lists.
+                pRetVal = NPGTableInfo(strMatchingKey)
 
                 If pRetVal <> eRetCode.failed Then
 
                     'チェック中
                     Call MessageOn(True, "Check Matching ...")
 
-                    pRetVal = MDBMatchingList(strTableInfo, True)
+                    pRetVal = MDBMatchingList(strMatchingKey, True)
 
                     'チェック中
                     Call MessageOn(True, "Delete Log File ...")

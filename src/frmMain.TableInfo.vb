@@ -21,8 +21,8 @@ Partial Public Class frmMain
 
         Dim alstNpgTable As New List(Of pinfNpgFields)
         Dim alstNpgTableField As New List(Of pinfNpgFields)
-        Dim pinfNpgTableFields As New pinfNpgFields
-        Dim pinfNpgColumn As New pinfNpgFields
+        Dim infNpgTable As New pinfNpgFields
+        Dim infNpgColumn As New pinfNpgFields
 
         Dim minfA As New minfServer
         Dim minfB As New minfServer
@@ -227,12 +227,12 @@ Partial Public Class frmMain
                     AddLog(strMsg, False, True, True)
                 Else
                     Do While NpgSqlReader.Read
-                        With pinfNpgTableFields
+                        With infNpgTable
                             .strRelkind = pGetRelkindToFullName(pIn2String(NpgSqlReader.Item("relkind"), False, "", False))
                             .strSchemaName = pIn2String(NpgSqlReader.Item("schema_name"), False, "", False)
                             .strTableName = pIn2String(NpgSqlReader.Item("TABLE_NAME"), False, "", False)
 
-                            alstNpgTable.Add(pinfNpgTableFields)
+                            alstNpgTable.Add(infNpgTable)
                         End With
                     Loop
                 End If
@@ -256,12 +256,12 @@ Partial Public Class frmMain
                 For WK_Cnt1 = 0 To alstNpgTable.Count - 1
 
                     Me.objProgressBar.Value = WK_Cnt1 + 1
-                    pinfNpgTableFields = alstNpgTable.Item(WK_Cnt1)
-                    lblMessageStatus.Text = " " & pinfNpgTableFields.strTableName
+                    infNpgTable = alstNpgTable.Item(WK_Cnt1)
+                    lblMessageStatus.Text = " " & infNpgTable.strTableName
                     pDoevents()
 
 
-                    pRetVal = pNPGTableNmToFieldInfo(mNpgSQLConn, pinfNpgTableFields.strSchemaName, pinfNpgTableFields.strTableName _
+                    pRetVal = pNPGTableNmToFieldInfo(mNpgSQLConn, infNpgTable.strSchemaName, infNpgTable.strTableName _
                                                    , alstNpgTableField, strMsg)
 
                     ' A table whose columns cannot be read is skipped, and its columns are not
@@ -274,7 +274,7 @@ Partial Public Class frmMain
 
                     For WK_Cnt2 = 0 To alstNpgTableField.Count - 1
 
-                        pinfNpgColumn = alstNpgTableField.Item(WK_Cnt2)
+                        infNpgColumn = alstNpgTableField.Item(WK_Cnt2)
 
                         ' OleDb matches ? by position, not by name. The parameters added below
                         ' must follow the order of the ? marks, which skip the numeric columns and
@@ -305,13 +305,13 @@ Partial Public Class frmMain
                         strSQL += " ,?"
                         strSQL += " ,?"
                         strSQL += " ,?"
-                        strSQL += " , " & pinfNpgColumn.intNo.ToString
+                        strSQL += " , " & infNpgColumn.intNo.ToString
                         strSQL += " ,?"
                         strSQL += " ,?"
                         strSQL += " ,?"
-                        strSQL += " , " & pinfNpgColumn.intCharacterLength.ToString
-                        strSQL += " , " & pinfNpgColumn.intNumericPrecision.ToString
-                        strSQL += " , " & pinfNpgColumn.intNumericScale.ToString
+                        strSQL += " , " & infNpgColumn.intCharacterLength.ToString
+                        strSQL += " , " & infNpgColumn.intNumericPrecision.ToString
+                        strSQL += " , " & infNpgColumn.intNumericScale.ToString
 
                         ' The same dtNow is used for every row of this run, in both tables.
                         strSQL += " ,'" & dtNow.ToString("yyyy/MM/dd HH:mm:ss") & "'"
@@ -326,12 +326,12 @@ Partial Public Class frmMain
                         MDBCmd.Parameters.AddWithValue("@server_name", If(minfW.strHostName, ""))
                         MDBCmd.Parameters.AddWithValue("@db_name", If(minfW.strDbName, ""))
                         MDBCmd.Parameters.AddWithValue("@user_name", If(minfW.strUserName, ""))
-                        MDBCmd.Parameters.AddWithValue("@relkind", If(pinfNpgTableFields.strRelkind, ""))
-                        MDBCmd.Parameters.AddWithValue("@schema_name", If(pinfNpgTableFields.strSchemaName, ""))
-                        MDBCmd.Parameters.AddWithValue("@table_name", If(pinfNpgTableFields.strTableName, ""))
-                        MDBCmd.Parameters.AddWithValue("@column_name", If(pinfNpgColumn.strFieldNm, ""))
-                        MDBCmd.Parameters.AddWithValue("@data_type", If(pinfNpgColumn.strTypeNm, ""))
-                        MDBCmd.Parameters.AddWithValue("@is_null_nm", If(pinfNpgColumn.strNullTypeNm, ""))
+                        MDBCmd.Parameters.AddWithValue("@relkind", If(infNpgTable.strRelkind, ""))
+                        MDBCmd.Parameters.AddWithValue("@schema_name", If(infNpgTable.strSchemaName, ""))
+                        MDBCmd.Parameters.AddWithValue("@table_name", If(infNpgTable.strTableName, ""))
+                        MDBCmd.Parameters.AddWithValue("@column_name", If(infNpgColumn.strFieldNm, ""))
+                        MDBCmd.Parameters.AddWithValue("@data_type", If(infNpgColumn.strTypeNm, ""))
+                        MDBCmd.Parameters.AddWithValue("@is_null_nm", If(infNpgColumn.strNullTypeNm, ""))
                         MDBCmd.ExecuteNonQuery()
                     Next
                 Next
